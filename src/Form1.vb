@@ -281,7 +281,7 @@ Public Class Form1
 			' first does not affect it.
 			e.Graphics.FillRectangle(Brushes.White, OffX+1360, OffY+180, 1000, 820)					'Cancellazione firma
 			Dim bmp2 As New Bitmap(950, 760)
-			Dim gr As Drawing.Graphics = Drawing.Graphics.FromImage(bmp2)
+			Dim gr As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp2)
 			gr.DrawImage(bmp, New Rectangle(0, 0, 950, 760), New Rectangle(1395, 212, 950, 760), GraphicsUnit.Pixel)	'Copia firma
 			e.Graphics.DrawImage(bmp2, OffX+150, OffY+2450, bmp2.Width, bmp2.Height)	'Incolla firma
 			If demo Then FacsSimile(bmp, e.Graphics)
@@ -322,7 +322,7 @@ Public Class Form1
 	''' the page diagonal, for example about -54.7 degrees for a 2480x3508 page. Shift applies the
 	''' right-half offset used on A3.
 	''' </summary>
-	Private Sub FacsSimile(bmp As Bitmap, gr As Drawing.Graphics, Optional Shift As Boolean = False)
+	Private Sub FacsSimile(bmp As Bitmap, gr As System.Drawing.Graphics, Optional Shift As Boolean = False)
 		Dim x As Integer=OffX
 		If Shift Then x += 2479
 
@@ -358,7 +358,7 @@ Public Class Form1
 
 				e.Graphics.FillRectangle(Brushes.White, OffX+1360, OffY+180, 1000, 820)					'Cancellazione firma
 				Dim bmp2 As New Bitmap(950, 760)
-				Dim gr As Drawing.Graphics = Drawing.Graphics.FromImage(bmp2)
+				Dim gr As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp2)
 				gr.DrawImage(bmp, New Rectangle(0, 0, 950, 760), New Rectangle(1395, 212, 950, 760), GraphicsUnit.Pixel)	'Copia firma
 				e.Graphics.DrawImage(bmp2, OffX+150, OffY+2450, bmp2.Width, bmp2.Height)	'Incolla firma
 				If demo Then FacsSimile(bmp, e.Graphics)
