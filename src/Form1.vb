@@ -103,7 +103,7 @@ Public Class Form1
 
 		'Controllo presenza file da stampare
 		Dim tmp As String = My.Computer.FileSystem.SpecialDirectories.Desktop
-		Dim file As String = tmp & "\Documento.pdf"
+		Dim file As String = IO.Path.Combine(tmp, "Documento.pdf")
 
 		If My.Computer.FileSystem.FileExists(file) = False Then
 			Errore("File ""Documento.pdf"" non trovato sul desktop")
@@ -260,7 +260,7 @@ Public Class Form1
 	Private Function Magik2Bmp(num As Integer) As Bitmap
 		Dim bmp As Bitmap
 		Dim s As New IO.MemoryStream
-		imgs(num).Write(s, CType(172, MagickFormat))
+		imgs(num).Write(s, MagickFormat.Png)
 		bmp = New Bitmap(s)
 		s.Dispose
 		Return bmp

@@ -182,9 +182,9 @@ Public Class Velvanor
 
             Static appData As String = ""
             If appData = "" Then
-                Dim sa() As String = My.Computer.FileSystem.SpecialDirectories.AllUsersApplicationData.Split("\")
+                Dim sa() As String = My.Computer.FileSystem.SpecialDirectories.AllUsersApplicationData.Split(IO.Path.DirectorySeparatorChar)
                 sa(sa.Length - 1) = ""
-                appData = String.Join("\", sa)
+                appData = String.Join(IO.Path.DirectorySeparatorChar, sa)
 
                 If DirDelete Then
                     Dim fv As FileVersionInfo = GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location)

@@ -27,10 +27,8 @@ Public Class Finestre
             Dim testo As FieldInfo = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If testo IsNot Nothing Then
                 Messaggi.Add(CStr(testo.GetValue(f)))
-                Dim risposta As DialogResult = If(f.Text = "ATTENZIONE", demo, DialogResult.OK)
-                For Each b As Button In f.Controls.OfType(Of Button)()
-                    If b.DialogResult = risposta Then b.PerformClick()
-                Next
+                ' Mono's message box buttons do not all carry their DialogResult: set the form's.
+                f.DialogResult = If(f.Text = "ATTENZIONE", demo, DialogResult.OK)
                 Exit For
             ElseIf TypeOf f Is Configurazione Then
                 Configurazioni += 1
