@@ -45,8 +45,8 @@ case "$1" in
 test)
   install
   printer
-  build tests/Tests.vbproj tests/bin/Debug/net48
   out=tests/bin/Debug/net48
+  build tests/Tests.vbproj $out
   console=${NUGET_PACKAGES:-$HOME/.nuget/packages}/nunit.consolerunner/3.22.0/tools/nunit3-console.exe
   result=$(mktemp)
   rc=0
@@ -60,8 +60,9 @@ test)
   ;;
 start)
   printer
-  build src/TT2112.vbproj src/bin/Debug/net48
-  run src/bin/Debug/net48 src/bin/Debug/net48/TT2112.exe
+  out=src/bin/Debug/net48
+  build src/TT2112.vbproj $out
+  run $out $out/TT2112.exe
   ;;
 *)
   echo "usage: sh run.sh test | start" >&2
