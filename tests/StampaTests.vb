@@ -18,7 +18,9 @@ Public Class StampaTests
 
     ''' <summary>Writes Documento.pdf on the desktop with Ghostscript, from a few lines of PostScript.</summary>
     Private Sub Documento(righe As List(Of String), Optional pagine As Integer = 4)
-        Dim ps As New Text.StringBuilder("%!PS" & Convert.ToChar(10) & "/Courier findfont 10 selectfont" & Convert.ToChar(10))
+        Dim ps As New Text.StringBuilder
+        ps.AppendLine("%!PS")
+        ps.AppendLine("/Courier findfont 10 selectfont")
         For p As Integer = 1 To pagine
             Dim testo As IEnumerable(Of String) = If(p = 1, righe, {"Pagina " & p})
             For i As Integer = 0 To testo.Count - 1
@@ -69,11 +71,11 @@ Public Class StampaTests
 
     ''' <summary>Presses Stampa on a new main window, answering the demo prompt as given.</summary>
     Private Function Stampa(main As Form1, Optional demo As DialogResult = DialogResult.Yes) As Finestre
-        Dim finestre As New Finestre(demo)
-        main.Show()
-        main.btnStampa.PerformClick()
-        finestre.Dispose()
-        Return finestre
+        Using finestre As New Finestre(demo)
+            main.Show()
+            main.btnStampa.PerformClick()
+            Return finestre
+        End Using
     End Function
 
     <Test>
