@@ -22,8 +22,13 @@ printer() {
     echo 'FileDevice Yes' >> /etc/cups/cups-files.conf
     pkill -x cupsd && sleep 1 || true
   fi
-  pgrep -x cupsd >/dev/null || cupsd
-  until lpstat -r 2>/dev/null | grep -q 'is running'; do sleep 1; done
+  lpstat -r 2>/dev/null | grep -q 'is running' || cupsd
+  tries=30
+  until lpstat -r 2>/dev/null | grep -q 'is running'; do
+    tries=$((tries - 1))
+    [ $tries -gt 0 ] || { echo "CUPS did not start" >&2; exit 1; }
+    sleep 1
+  done
   lpstat -v $QUEUE >/dev/null 2>&1 ||
     lpadmin -p $QUEUE -E -v file://$QUEUE_FILE -m drv:///sample.drv/generic.ppd -o PageSize=A4 2>/dev/null
 }
@@ -34,11 +39,12 @@ build() {
   gcc -shared -fPIC -o "$2/magickpreload.so" stubs/magickpreload.c -ldl
 }
 
-# Runs a Mono program on the current display, or under Xvfb when there is none.
+# Runs a Mono program (after any command given first, such as a time limit) on the current
+# display, or under Xvfb when there is none.
 run() (
   export LD_PRELOAD="$PWD/$1/magickpreload.so" MONO_IOMAP=all
   shift
-  if [ -n "$DISPLAY" ]; then exec mono "$@"; else exec xvfb-run -a mono "$@"; fi
+  if [ -n "$DISPLAY" ]; then exec "$@"; else exec xvfb-run -a "$@"; fi
 )
 
 case "$1" in
@@ -51,8 +57,9 @@ test)
   result=$(mktemp)
   rc=0
   # The tests get a home of their own: they put Documento.pdf on its desktop and save settings.
-  (unset DISPLAY; HOME=$(mktemp -d) run $out $console $out/Tests.dll --inprocess --noheader \
-    --result="$result") || rc=$?
+  # Each test's name is printed as it starts, and a run that hangs is stopped after 20 minutes.
+  (unset DISPLAY; HOME=$(mktemp -d) run $out timeout -k 10 1200 mono $console $out/Tests.dll --inprocess \
+    --noheader --labels=Before --result="$result") || rc=$?
   passed=$(sed -n 's/.*<test-run [^>]* passed="\([0-9]*\)".*/\1/p' "$result")
   failed=$(sed -n 's/.*<test-run [^>]* failed="\([0-9]*\)".*/\1/p' "$result")
   echo "${passed:-0} passed, ${failed:-0} failed"
@@ -62,7 +69,7 @@ start)
   printer
   out=src/bin/Debug/net48
   build src/TT2112.vbproj $out
-  run $out $out/TT2112.exe
+  run $out mono $out/TT2112.exe
   ;;
 *)
   echo "usage: sh run.sh test | start" >&2
