@@ -128,13 +128,20 @@ Public Class Form1
 			pdft.StartInfo.FileName = "pdftotext.exe"
 			pdft.StartInfo.Arguments = codP
 			pdft.StartInfo.WindowStyle = System.Diagnostics.ProcessWindowStyle.Hidden
-			pdft.Start()
-			pdft.WaitForExit()
+			Try
+				pdft.Start()
+				pdft.WaitForExit()
+			Catch ex As System.ComponentModel.Win32Exception
+				' A missing pdftotext.exe writes no text file, as a damaged PDF does: both end at cod. 1.
+			End Try
 		End Using
 
-		Dim righe() As String = System.IO.File.ReadAllLines(txt)
-		' The text file is removed before any exit that can follow.
-		My.Computer.FileSystem.DeleteFile(txt)
+		Dim righe() As String = {}
+		If My.Computer.FileSystem.FileExists(txt) Then
+			righe = System.IO.File.ReadAllLines(txt)
+			' The text file is removed before any exit that can follow.
+			My.Computer.FileSystem.DeleteFile(txt)
+		End If
 
 		' Requiring 50 lines also guarantees that righe(4) and righe(5) exist.
 		If righe.Length < 50 Then

@@ -4,6 +4,7 @@ Public Class StampaTests
     Private Const FileCoda As String = "/tmp/TT2112.ps"
     Private ReadOnly impostazioni As TT2112.My.MySettings = TT2112.My.MySettings.Default
     Private ReadOnly percorso As String = IO.Path.Combine(Microsoft.VisualBasic.FileIO.SpecialDirectories.Desktop, "Documento.pdf")
+    Private ReadOnly estrattore As String = IO.Path.Combine(TestContext.CurrentContext.TestDirectory, "pdftotext.exe")
 
     ''' <summary>The first page's lines as the program expects them from pdftotext -layout.</summary>
     Private Shared Function Righe() As List(Of String)
@@ -69,6 +70,11 @@ Public Class StampaTests
         Documento(Righe())
     End Sub
 
+    <TearDown>
+    Public Sub Ripristina()
+        If IO.File.Exists(estrattore & ".tolto") Then IO.File.Move(estrattore & ".tolto", estrattore)
+    End Sub
+
     ''' <summary>Presses Stampa on a new main window, answering the demo prompt as given.</summary>
     Private Function Stampa(main As Form1, Optional demo As DialogResult = DialogResult.Yes) As Finestre
         Using finestre As New Finestre(demo)
@@ -106,6 +112,8 @@ Public Class StampaTests
     <TestCase("nessun documento", "File ""Documento.pdf"" non trovato sul desktop", False)>
     <TestCase("nessuna pagina", "Nessuna pagina selezionata da stampare, modificare la configurazione", True)>
     <TestCase("poche righe", "File ""Documento.pdf"" non conforme al formato richiesto (cod. 1)", False)>
+    <TestCase("PDF danneggiato", "File ""Documento.pdf"" non conforme al formato richiesto (cod. 1)", False)>
+    <TestCase("pdftotext assente", "File ""Documento.pdf"" non conforme al formato richiesto (cod. 1)", False)>
     <TestCase("riga 5", "File ""Documento.pdf"" non conforme al formato richiesto (cod. 2)", False)>
     <TestCase("riga 4", "File ""Documento.pdf"" non conforme al formato richiesto (cod. 3)", False)>
     <TestCase("tre pagine", "File ""Documento.pdf"" non conforme al formato richiesto (cod. 4)", False)>
@@ -122,6 +130,8 @@ Public Class StampaTests
                 impostazioni.PrnRichiedente = False
                 impostazioni.PrnEsiti = False
             Case "poche righe" : Documento(r.GetRange(0, 40))
+            Case "PDF danneggiato" : IO.File.WriteAllText(percorso, "%PDF-1.4")
+            Case "pdftotext assente" : IO.File.Move(estrattore, estrattore & ".tolto")
             Case "riga 5"
                 r(5) = "Alla Direzione"
                 Documento(r)
