@@ -268,7 +268,10 @@ Public Class Form1
 		Dim bmp As Bitmap
 		Dim s As New IO.MemoryStream
 		imgs(num).Write(s, MagickFormat.Png)
-		bmp = New Bitmap(s)
+		' A bitmap read from a stream needs that stream while it lives: the copy does not.
+		Using img As New Bitmap(s)
+			bmp = New Bitmap(img)
+		End Using
 		s.Dispose
 		Return bmp
 	End Function

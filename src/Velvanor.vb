@@ -145,7 +145,11 @@ Public Class Velvanor
     Public Shared Function ImageFromFile(ImageName As String) As Bitmap
 
         Dim fs As New FileStream(ImageName, FileMode.Open, FileAccess.Read)
-        Dim im As New Bitmap(fs)
+        Dim im As Bitmap
+        ' A bitmap read from a stream needs that stream while it lives: the copy does not.
+        Using src As New Bitmap(fs)
+            im = New Bitmap(src)
+        End Using
         fs.Close()
         Return im     ' e l'immagine è caricata
 
