@@ -294,6 +294,8 @@ Public Class Form1
 			Dim gr As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp2)
 			gr.DrawImage(bmp, New Rectangle(0, 0, 950, 760), New Rectangle(1395, 212, 950, 760), GraphicsUnit.Pixel)	'Copia firma
 			e.Graphics.DrawImage(bmp2, OffX+150, OffY+2450, bmp2.Width, bmp2.Height)	'Incolla firma
+			gr.Dispose
+			bmp2.Dispose
 			If demo Then FacsSimile(bmp, e.Graphics)
 			bmp.Dispose
 
@@ -371,6 +373,8 @@ Public Class Form1
 				Dim gr As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp2)
 				gr.DrawImage(bmp, New Rectangle(0, 0, 950, 760), New Rectangle(1395, 212, 950, 760), GraphicsUnit.Pixel)	'Copia firma
 				e.Graphics.DrawImage(bmp2, OffX+150, OffY+2450, bmp2.Width, bmp2.Height)	'Incolla firma
+				gr.Dispose
+				bmp2.Dispose
 				If demo Then FacsSimile(bmp, e.Graphics)
 				bmp.Dispose
 

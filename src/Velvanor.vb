@@ -90,6 +90,7 @@ Public Class Velvanor
 
         Dim dr As DialogResult = form.ShowDialog
         txtValue = txtVal.Text
+        form.Dispose()
 
         Return dr
 
