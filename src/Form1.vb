@@ -79,14 +79,12 @@ Public Class Form1
 				stamp = True
 				pd.PrinterSettings.PrinterName = p
 				If My.Settings.A3 Then
-					Dim paA3 As Boolean
 					For Each ps As PaperSize In pd.PrinterSettings.PaperSizes
 						If ps.Kind = PaperKind.A3  Then
-							paA3=True
+							A3=True
 							Exit For
 						End If
 					Next
-					A3 = paA3
 					If A3 = False Then
 						Errore("La stampante """ & My.Settings.Stampante & """ non supporta il formato A3", True)
 						Exit Sub
@@ -102,8 +100,7 @@ Public Class Form1
 		End If
 
 		'Controllo presenza file da stampare
-		Dim tmp As String = My.Computer.FileSystem.SpecialDirectories.Desktop
-		Dim file As String = IO.Path.Combine(tmp, "Documento.pdf")
+		Dim file As String = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Desktop, "Documento.pdf")
 
 		If My.Computer.FileSystem.FileExists(file) = False Then
 			Errore("File ""Documento.pdf"" non trovato sul desktop")
