@@ -187,10 +187,10 @@ Public Class Form1
 		lblWait.Refresh
 		Application.DoEvents
 
-		Dim [set] As New MagickReadSettings
-		[set].Density=New Density(300, 300)
+		Dim settings As New MagickReadSettings
+		settings.Density=New Density(300, 300)
 		imgs=New MagickImageCollection()
-		imgs.Read(file, [set])
+		imgs.Read(file, settings)
 		' Errore does not hide the wait label, so it is hidden first.
 		If imgs.Count <> 4 Then
 			lblWait.Visible = False
@@ -261,7 +261,7 @@ Public Class Form1
 		End If
 	End Sub
 
-	Private Function Magik2Bmp(num As Integer) As Bitmap
+	Private Function Magick2Bmp(num As Integer) As Bitmap
 		Dim bmp As Bitmap
 		Dim s As New IO.MemoryStream
 		imgs(num).Write(s, MagickFormat.Png)
@@ -280,7 +280,7 @@ Public Class Form1
 		Dim bmp As Bitmap
 
 		If Npage = 1 Then
-			bmp = Magik2Bmp(2) 'Pag.2
+			bmp = Magick2Bmp(2) 'Pag.2
 			e.Graphics.DrawImage(bmp, OffX, OffY, bmp.Width, bmp.Height)
 
 			' The blanked box spans x 1360-2360 and y 180-1000, which encloses the 950x760 area
@@ -296,7 +296,7 @@ Public Class Form1
 			If demo Then FacsSimile(bmp, e.Graphics)
 			bmp.Dispose
 
-			bmp = Magik2Bmp(3) 'Pag.3
+			bmp = Magick2Bmp(3) 'Pag.3
 			' After this transform, a point (x, y) lands at (y, 3508 - x). 3508 is the A4 height
 			' in these units (297 mm).
 			e.Graphics.TranslateTransform(0, 3508)
@@ -305,7 +305,7 @@ Public Class Form1
 			e.Graphics.ResetTransform
 			bmp.Dispose
 
-			bmp = Magik2Bmp(1) 'Pag.1
+			bmp = Magick2Bmp(1) 'Pag.1
 			' 2479 is about one A4 width (210 mm), so this page fills the right half of the A3
 			' landscape sheet.
 			e.Graphics.DrawImage(bmp, OffX+2479, OffY, bmp.Width, bmp.Height)
@@ -317,7 +317,7 @@ Public Class Form1
 			If My.Settings.PrnUfficio = False Then Npage=-1
 			e.HasMorePages = Npage > 0
 		Else
-			bmp = Magik2Bmp(0) 'Pag.0
+			bmp = Magick2Bmp(0) 'Pag.0
 			e.Graphics.DrawImage(bmp, OffX, OffY, bmp.Width, bmp.Height)
 			If demo Then FacsSimile(bmp, e.Graphics)
 			bmp.Dispose
@@ -349,7 +349,7 @@ Public Class Form1
 		Dim bmp As Bitmap
 
 		If Npage = 1 Then
-			bmp = Magik2Bmp(1) 'Pag.1
+			bmp = Magick2Bmp(1) 'Pag.1
 			e.Graphics.DrawImage(bmp, OffX, OffY, bmp.Width, bmp.Height)
 			If demo Then FacsSimile(bmp, e.Graphics)
 			bmp.Dispose
@@ -362,7 +362,7 @@ Public Class Form1
 			e.HasMorePages = Npage > 0
 		Else
 			If Npage = 2 Then
-				bmp = Magik2Bmp(2)	'Pag.2
+				bmp = Magick2Bmp(2)	'Pag.2
 				e.Graphics.DrawImage(bmp, OffX, OffY, bmp.Width, bmp.Height)
 
 				e.Graphics.FillRectangle(Brushes.White, OffX+1360, OffY+180, 1000, 820)					'Cancellazione firma
@@ -375,7 +375,7 @@ Public Class Form1
 				If demo Then FacsSimile(bmp, e.Graphics)
 				bmp.Dispose
 
-				bmp = Magik2Bmp(3)	'Pag.3
+				bmp = Magick2Bmp(3)	'Pag.3
 				e.Graphics.TranslateTransform(0, 3508)
 				e.Graphics.RotateTransform(-90)
 				e.Graphics.DrawImage(bmp, 0-OffY, OffX+1240, bmp.Width, bmp.Height)
@@ -386,7 +386,7 @@ Public Class Form1
 				If My.Settings.PrnUfficio = False Then Npage=-1
 				e.HasMorePages = Npage > 0
 			Else
-				bmp = Magik2Bmp(0) 'Pag.0
+				bmp = Magick2Bmp(0) 'Pag.0
 				e.Graphics.DrawImage(bmp, OffX, OffY, bmp.Width, bmp.Height)
 				If demo Then FacsSimile(bmp, e.Graphics)
 				bmp.Dispose
