@@ -13,7 +13,7 @@ Public Class Velvanor
 
 #Region "Dichiarazioni"
 
-    Public Shared utf8wBOM As New UTF8Encoding(False)
+    Public Shared utf8NoBOM As New UTF8Encoding(False)
 
     Public Shared ReadOnly vbTab As String = Convert.ToChar(9)
     Public Shared ReadOnly vbCr As String = Convert.ToChar(13)
@@ -158,7 +158,7 @@ Public Class Velvanor
 
     Public Shared Sub SaveToDesktop(FileName As String, Text As String)
 
-        My.Computer.FileSystem.WriteAllText(My.Computer.FileSystem.SpecialDirectories.Desktop & "/" & FileName, Text, False, utf8wBOM)
+        My.Computer.FileSystem.WriteAllText(My.Computer.FileSystem.SpecialDirectories.Desktop & "/" & FileName, Text, False, utf8NoBOM)
 
     End Sub
 
